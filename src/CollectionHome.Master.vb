@@ -141,10 +141,10 @@ Namespace ASP
             parser.AddParsedSubObject(jqueryUiStyle)
             ' Resource text is placed between the jQuery UI stylesheet and the clock stylesheet,
             ' so the links keep their order around it.
-            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 348, True))
+            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 6, True))
             clockStyle = __BuildControl__control8()
             parser.AddParsedSubObject(clockStyle)
-            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(348, 12490, True))
+            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(6, 6, True))
             headHolder = __BuildControlhead()
             parser.AddParsedSubObject(headHolder)
             Return headCtrl
@@ -291,10 +291,9 @@ Namespace ASP
         Private Sub __Renderform1(ByVal __w As HtmlTextWriter, ByVal parameterContainer As Control)
             __w.Write(vbCrLf & "    ")
             parameterContainer.Controls(0).RenderControl(__w)
-            ' The resource pieces sit end to end: 0+348, 348+12490=12838, 12838+279=13117,
-            ' 13117+646=13763, 13763+316=14079, 14079+469=14548, 14548+735=15283. Changing one
-            ' length means moving every later offset.
-            Me.WriteUTF8ResourceString(__w, 12838, 279, True)
+            ' The resource pieces sit end to end: 0+6, 6+6=12, 12+78=90, 90+92=182, 182+72=254,
+            ' 254+43=297, 297+32=329. Changing one length means moving every later offset.
+            Me.WriteUTF8ResourceString(__w, 12, 78, True)
             ' The next literal opens by closing a quoted attribute, so the logo value lands inside
             ' that attribute as written and must not contain a double quote.
             __w.Write(Global.AssemblyInfo.GetProductLogo())
@@ -313,19 +312,19 @@ Namespace ASP
             ' The time uses the 12-hour clock with an AM/PM marker and is taken when the page
             ' renders.
             __w.Write(DateTime.Now.ToString("hh:mm tt", System.Globalization.CultureInfo.InvariantCulture))
-            Me.WriteUTF8ResourceString(__w, 13117, 646, True)
+            Me.WriteUTF8ResourceString(__w, 90, 92, True)
             ' ToString throws if the session has no "UserRealName" entry. IIf evaluates both
             ' branches, so "UserName" is read even when the real name is used. A real name that is
             ' only blanks falls back to the user name.
             __w.Write(StrConv(CStr(IIf(Me.Session("UserRealName").ToString().Trim().Length > 0, Me.Session("UserRealName"), Me.Session("UserName"))), VbStrConv.ProperCase, 0))
-            Me.WriteUTF8ResourceString(__w, 13763, 316, True)
+            Me.WriteUTF8ResourceString(__w, 182, 72, True)
             ' Same name rule as above, written a second time into a later part of the markup.
             __w.Write(StrConv(CStr(IIf(Me.Session("UserRealName").ToString().Trim().Length > 0, Me.Session("UserRealName"), Me.Session("UserName"))), VbStrConv.ProperCase, 0))
             __w.Write("</span><br />" & vbCrLf & "                    <span class=""TextNormal"">" & vbCrLf & "                        ")
             ' The designation is shown in proper case. LCID 0 uses the current culture's casing
             ' rules.
             __w.Write(StrConv(CStr(Me.Session("Designation")), VbStrConv.ProperCase, 0))
-            Me.WriteUTF8ResourceString(__w, 14079, 469, True)
+            Me.WriteUTF8ResourceString(__w, 254, 43, True)
             parameterContainer.Controls(4).RenderControl(__w)
             __w.Write(vbCrLf & "        </div>" & vbCrLf & "    </div>" & vbCrLf & "         <div id=""divLeftMenu"" data-out=""0"" style=""width: 20%; float: left"">" & vbCrLf & "        ")
             parameterContainer.Controls(5).RenderControl(__w)
@@ -339,7 +338,7 @@ Namespace ASP
             __w.Write(Global.AssemblyInfo.GetLicenseType())
             __w.Write("'>" & vbCrLf & "        <p>" & vbCrLf & "            ")
             __w.Write(Global.AssemblyInfo.GetApplicationFooterNote())
-            Me.WriteUTF8ResourceString(__w, 14548, 735, True)
+            Me.WriteUTF8ResourceString(__w, 297, 32, True)
         End Sub
 
         <DebuggerNonUserCode()>

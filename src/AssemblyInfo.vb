@@ -1,0 +1,18 @@
+Imports System.Configuration
+
+''' <summary>
+''' The site's product settings, read from the appSettings of its web.config.
+''' </summary>
+Public Class AssemblyInfo
+    Public Shared Function GetProductLogo() As String
+        Return ConfigurationManager.AppSettings("ProductLogo")
+    End Function
+
+    Public Shared Function GetLicenseType() As String
+        Return ConfigurationManager.AppSettings("LicenseType")
+    End Function
+
+    Public Shared Function GetApplicationFooterNote() As String
+        Return ConfigurationManager.AppSettings("ApplicationFooterNote")
+    End Function
+End Class
