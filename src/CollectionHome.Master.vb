@@ -126,27 +126,18 @@ Namespace ASP
         Private Function __BuildControl__control2() As HtmlHead
             ' The argument is the tag name of the rendered head element.
             Dim headCtrl As New HtmlHead("head")
-            Dim titleCtrl As HtmlTitle = __BuildControl__control3()
-            Dim favicon, emrStyle, fdStyle, jqueryUiStyle, clockStyle As HtmlLink
-            Dim headHolder As ContentPlaceHolder
             Dim parser As IParserAccessor = headCtrl
-            parser.AddParsedSubObject(titleCtrl)
-            favicon = __BuildControl__control4()
-            parser.AddParsedSubObject(favicon)
-            emrStyle = __BuildControl__control5()
-            parser.AddParsedSubObject(emrStyle)
-            fdStyle = __BuildControl__control6()
-            parser.AddParsedSubObject(fdStyle)
-            jqueryUiStyle = __BuildControl__control7()
-            parser.AddParsedSubObject(jqueryUiStyle)
+            parser.AddParsedSubObject(__BuildControl__control3())
+            parser.AddParsedSubObject(__BuildControl__control4())
+            parser.AddParsedSubObject(__BuildControl__control5())
+            parser.AddParsedSubObject(__BuildControl__control6())
+            parser.AddParsedSubObject(__BuildControl__control7())
             ' Resource text is placed between the jQuery UI stylesheet and the clock stylesheet,
             ' so the links keep their order around it.
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 6, True))
-            clockStyle = __BuildControl__control8()
-            parser.AddParsedSubObject(clockStyle)
+            parser.AddParsedSubObject(__BuildControl__control8())
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(6, 6, True))
-            headHolder = __BuildControlhead()
-            parser.AddParsedSubObject(headHolder)
+            parser.AddParsedSubObject(__BuildControlhead())
             Return headCtrl
         End Function
 
@@ -343,15 +334,11 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Sub __BuildControlTree(ByVal __ctrl As collection_collectionhome_master)
-            Dim headCtrl As HtmlHead
-            Dim formCtrl As HtmlForm
             Dim parser As IParserAccessor = __ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"">" & vbCrLf))
-            headCtrl = __BuildControl__control2()
-            parser.AddParsedSubObject(headCtrl)
+            parser.AddParsedSubObject(__BuildControl__control2())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<body>" & vbCrLf & "    "))
-            formCtrl = __BuildControlform1()
-            parser.AddParsedSubObject(formCtrl)
+            parser.AddParsedSubObject(__BuildControlform1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf & vbCrLf))
         End Sub
 
